@@ -1,3 +1,5 @@
+Friend Delegate Sub MethodCallInvoker(ByVal args() As Object)
+
 Friend Class ControlInvoker
     Private control As Control
     Private argumentInvokeList As New Queue

@@ -1,0 +1,11 @@
+Module mdlSendKeys
+
+    ''' <summary>
+    ''' Types the text as it is into the window that has focus, then Enter. SendKeys' special
+    ''' characters are put in braces so they are typed, not read as commands.
+    ''' </summary>
+    Public Sub MySendKeys(ByVal strText As String)
+        SendKeys.SendWait(System.Text.RegularExpressions.Regex.Replace(strText, "[+^%~(){}\[\]]", "{$0}") & "{ENTER}")
+    End Sub
+
+End Module
