@@ -1,0 +1,93 @@
+Imports System.Reflection
+
+''' <summary>
+''' Runs the SQL Server stand-in once for the whole test run, points the program's settings at it
+''' and at a test device folder, and answers the dialogs that the code under test opens.
+''' </summary>
+Public Module TestSupport
+    Public Const StandInPort As Integer = 14334
+    Public ReadOnly DeviceFolder As String = Path.Combine(Path.GetTempPath(), "EvteNoTestDevice")
+    Private mStandIn As Process
+
+    Public Sub StartStandIn()
+        If mStandIn Is Nothing Then
+            Environment.SetEnvironmentVariable("EVTENO_DEVICE_DIR", DeviceFolder)
+            Dim strRoot As String = Assembly.GetExecutingAssembly.Location
+            Do Until Directory.Exists(Path.Combine(strRoot, "stubs"))
+                strRoot = Path.GetDirectoryName(strRoot.TrimEnd("/"c))
+            Loop
+            Dim strDatabase As String = Path.Combine(Path.GetTempPath(), "EvteNoTests.db3")
+            File.Delete(strDatabase)
+            Dim info As New ProcessStartInfo("mono", """" & Path.Combine(strRoot, "stubs/SqlServer/bin/Debug/net48/SqlServerStandIn.exe") & """ " & StandInPort & " """ & strDatabase & """")
+            info.UseShellExecute = False
+            info.RedirectStandardOutput = True
+            mStandIn = Process.Start(info)
+            mStandIn.StandardOutput.ReadLine()
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() mStandIn.Kill()
+            gConnectionString = "Data Source=127.0.0.1," & StandInPort & ";Initial Catalog=EvteNo;User ID=evteno;Password=evteno;Connect Timeout=5"
+            gSQLCEConnectionString = "Data Source=\My Documents\EvteNo.sdf"
+            intDelayBeforeSend = 0
+            intDelayBetweenTrans = 0
+        End If
+        clsDatabaseFunctions.ExecuteNonQuery(gConnectionString, CommandType.Text, "DELETE FROM Transactions")
+        Dialogs.Clear()
+        mAnswers.Clear()
+    End Sub
+
+    ''' <summary>Adds a row through the program's own insert; the new TransactionID is returned.</summary>
+    Public Function AddRow(ByVal strUser As String, ByVal strItem As String, ByVal dt As DateTime, ByVal intType As TransactionType, _
+                           Optional ByVal blnSent As Boolean = False, Optional ByVal blnError As Boolean = False) As Long
+        Assert.True(clsDatabaseFunctions.InsertTransactions(strUser, strItem, dt, intType, blnSent, blnError, intType.ToString))
+        Return clsDatabaseFunctions.ReturnDataset(gConnectionString, "SELECT MAX(TransactionID) FROM Transactions").Tables(0).Rows(0)(0)
+    End Function
+
+    Public Function Rows(ByVal strWhere As String) As DataRowCollection
+        Return clsDatabaseFunctions.ReturnDataset(gConnectionString, "SELECT * FROM Transactions WHERE " & strWhere & " ORDER BY TransactionID").Tables(0).Rows
+    End Function
+
+    ' "Caption: text" of every modal dialog seen, in order.
+    Public Dialogs As New List(Of String)
+    Private mAnswers As New Queue(Of Action(Of Form))
+    Private WithEvents mTimer As New Timer With {.Interval = 100}
+    Private mAnswered As New List(Of Form)
+
+    ''' <summary>Answers the next modal dialogs in order; a dialog with no answer left is closed.</summary>
+    Public Sub Answer(ByVal ParamArray answers() As Action(Of Form))
+        For Each a In answers
+            mAnswers.Enqueue(a)
+        Next
+        mTimer.Stop()
+        mTimer.Start()
+    End Sub
+
+    Public Function Press(ByVal strButton As String) As Action(Of Form)
+        Return Sub(frm) FindButton(frm, strButton).PerformClick()
+    End Function
+
+    Public Function FindButton(ByVal ctl As Control, ByVal strText As String) As Button
+        For Each child As Control In ctl.Controls
+            If TypeOf child Is Button AndAlso child.Text.Replace("&", "") = strText Then Return child
+            Dim found As Button = FindButton(child, strText)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    Private Sub mTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mTimer.Tick
+        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
+            If Not frm.Modal OrElse mAnswered.Contains(frm) Then Continue For
+            mAnswered.Add(frm)
+            Dim field As FieldInfo = frm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Dialogs.Add(frm.Text & ": " & If(field Is Nothing, "", field.GetValue(frm)))
+            If mAnswers.Count > 0 Then mAnswers.Dequeue()(frm) Else frm.Close()
+        Next
+    End Sub
+
+    ''' <summary>Collects what is typed into a form: characters as they are, Enter as "|".</summary>
+    Public Function Typed(ByVal frm As Form) As System.Text.StringBuilder
+        Dim sb As New System.Text.StringBuilder
+        frm.KeyPreview = True
+        AddHandler frm.KeyPress, Sub(s, e) sb.Append(If(e.KeyChar = ControlChars.Cr, "|"c, e.KeyChar))
+        Return sb
+    End Function
+End Module
