@@ -5,7 +5,7 @@ Imports System.Reflection
 ''' and at a test device folder, and answers the dialogs that the code under test opens.
 ''' </summary>
 Public Module TestSupport
-    Public Const StandInPort As Integer = 14334
+    Public ReadOnly StandInPort As Integer = 20000 + Process.GetCurrentProcess.Id Mod 10000
     Public ReadOnly DeviceFolder As String = Path.Combine(Path.GetTempPath(), "EvteNoTestDevice")
     Private mStandIn As Process
 
@@ -16,7 +16,7 @@ Public Module TestSupport
             Do Until Directory.Exists(Path.Combine(strRoot, "stubs"))
                 strRoot = Path.GetDirectoryName(strRoot.TrimEnd("/"c))
             Loop
-            Dim strDatabase As String = Path.Combine(Path.GetTempPath(), "EvteNoTests.db3")
+            Dim strDatabase As String = Path.Combine(Path.GetTempPath(), "EvteNoTests" & StandInPort & ".db3")
             File.Delete(strDatabase)
             Dim info As New ProcessStartInfo("mono", """" & Path.Combine(strRoot, "stubs/SqlServer/bin/Debug/net48/SqlServerStandIn.exe") & """ " & StandInPort & " """ & strDatabase & """")
             info.UseShellExecute = False
@@ -79,7 +79,10 @@ Public Module TestSupport
             mAnswered.Add(frm)
             Dim field As FieldInfo = frm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             Dialogs.Add(frm.Text & ": " & If(field Is Nothing, "", field.GetValue(frm)))
-            If mAnswers.Count > 0 Then mAnswers.Dequeue()(frm) Else frm.Close()
+            ' Answered from the dialog's own message loop, so a dialog that the answer opens is
+            ' answered too.
+            Dim answer As Action(Of Form) = If(mAnswers.Count > 0, mAnswers.Dequeue(), Sub(f) f.Close())
+            frm.BeginInvoke(answer, frm)
         Next
     End Sub
 
