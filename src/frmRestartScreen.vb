@@ -5,7 +5,7 @@ Public Class frmRestartScreen
     ''' start reads the new settings.
     ''' </summary>
     Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
-        Application.Exit()
+        Environment.Exit(0)
     End Sub
 
 End Class

@@ -78,7 +78,7 @@ Public Class ErrorListTests
 
         frm.chkAll.Checked = False
         frm.dg.Rows(1).Selected = True
-        Dim sbTyped = Typed(frm)
+        Dim sbTyped = Typed()
         Answer(Press("OK"), Press("OK"))
         frm.btnSendDummyTrans.PerformClick()
         Assert.Equal("U2|ITEM2|", sbTyped.ToString)

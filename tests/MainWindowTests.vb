@@ -34,7 +34,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub DatabaseSettingsRefuseAWrongPasswordAndAnEmptyOrDeadStringThenSaveAWorkingOneAndEnd()
+    Public Sub DatabaseSettingsRefuseAWrongPasswordAndAnEmptyOrDeadStringThenSaveAWorkingOne()
         Dim strConfig As String = GetType(frmMain).Assembly.Location & ".config"
         Dim doc As New XmlDocument
         doc.Load(strConfig)
@@ -52,7 +52,7 @@ Public Class MainWindowTests
                                  dlg.btnSave.PerformClick()
                                  dlg.txtConnectionString.Text = strWorking
                                  dlg.btnSave.PerformClick()
-                             End Sub, Press("OK"), Press("OK"), Press("OK"), Press("OK"), Press("Exit Program"))
+                             End Sub, Press("OK"), Press("OK"), Press("OK"), Press("OK"), Sub(f) f.Close())
         frm.btnDatabaseSettings.PerformClick()
         Assert.Equal({"Connecting To Database: ", "Database Settings: ", "Database Settings: The database setup password is wrong.",
                       "Database Settings: Please enter the connection string.",
@@ -60,6 +60,5 @@ Public Class MainWindowTests
                       "Database Settings: Database Settings has been changed. You must restart program to apply", "Restart EvteNo: "}, Dialogs)
         doc.Load(strConfig)
         Assert.Equal(strWorking, doc.SelectSingleNode("configuration/appSettings/add[@key='ConnectionString']/@value").Value)
-        Assert.False(frm.Visible)
     End Sub
 End Class

@@ -12,9 +12,9 @@ Public Class SendTests
         frm.Dispose()
     End Sub
 
-    Private Sub ShowMain()
+    Private Sub ShowMain(Optional ByVal afterKey As Action(Of String) = Nothing)
         frm.Show()
-        sbTyped = Typed(frm)
+        sbTyped = Typed(afterKey)
     End Sub
 
     <Fact>
@@ -43,13 +43,12 @@ Public Class SendTests
         AddRow("U1", "BOOK1", #12/16/2026 9:00:00 AM#, TransactionType.Issue)
         AddRow("U1", "BOOK2", #12/16/2026 9:01:00 AM#, TransactionType.Issue)
         AddRow("U2", "BOOK3", #12/16/2026 9:02:00 AM#, TransactionType.Return)
-        ShowMain()
-        AddHandler frm.KeyPress, Sub(s, e)
-                                     If sbTyped.ToString = "U1|BOOK1|" Then
-                                         frm.btnSend.PerformClick()
-                                         frm.btnStop.PerformClick()
-                                     End If
-                                 End Sub
+        ShowMain(Sub(strTyped)
+                     If strTyped = "U1|BOOK1|" Then
+                         frm.btnSend.PerformClick()
+                         frm.btnStop.PerformClick()
+                     End If
+                 End Sub)
         Answer(Press("OK"))
         frm.btnSend.PerformClick()
 

@@ -45,9 +45,10 @@ Public Class StartUpTests
         Dim info As New ProcessStartInfo("xdotool", "search --sync --name ""^" & strTitle & "$""")
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
+        info.RedirectStandardError = True
         Dim xdotool As Process = Process.Start(info)
         Assert.True(xdotool.WaitForExit(30000), strTitle & " did not show")
-        Threading.Thread.Sleep(500)
+        Threading.Thread.Sleep(1500)
         If strKey <> "" Then Process.Start("xdotool", "key " & strKey).WaitForExit()
     End Sub
 

@@ -6,7 +6,7 @@ Imports System.Reflection
 ''' </summary>
 Public Module TestSupport
     Public ReadOnly StandInPort As Integer = 20000 + Process.GetCurrentProcess.Id Mod 10000
-    Public ReadOnly DeviceFolder As String = Path.Combine(Path.GetTempPath(), "EvteNoTestDevice")
+    Public ReadOnly DeviceFolder As String = Path.Combine(Path.GetTempPath(), "EvteNoTestDevice" & StandInPort)
     Private mStandIn As Process
 
     Public Sub StartStandIn()
@@ -86,11 +86,27 @@ Public Module TestSupport
         Next
     End Sub
 
-    ''' <summary>Collects what is typed into a form: characters as they are, Enter as "|".</summary>
-    Public Function Typed(ByVal frm As Form) As System.Text.StringBuilder
-        Dim sb As New System.Text.StringBuilder
-        frm.KeyPreview = True
-        AddHandler frm.KeyPress, Sub(s, e) sb.Append(If(e.KeyChar = ControlChars.Cr, "|"c, e.KeyChar))
-        Return sb
+    ''' <summary>
+    ''' Collects what is typed into the program's windows, whichever has focus: characters as they
+    ''' are, Enter as "|". afterKey sees the text after each key.
+    ''' </summary>
+    Public Function Typed(Optional ByVal afterKey As Action(Of String) = Nothing) As System.Text.StringBuilder
+        Dim filter As New KeyFilter With {.AfterKey = afterKey}
+        Application.AddMessageFilter(filter)
+        Return filter.Text
     End Function
+
+    Private Class KeyFilter
+        Implements IMessageFilter
+        Public Text As New System.Text.StringBuilder
+        Public AfterKey As Action(Of String)
+
+        Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+            If m.Msg = &H102 Then
+                Text.Append(If(m.WParam.ToInt32 = 13, "|"c, ChrW(m.WParam.ToInt32)))
+                If AfterKey IsNot Nothing Then AfterKey(Text.ToString)
+            End If
+            Return False
+        End Function
+    End Class
 End Module
