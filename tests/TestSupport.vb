@@ -29,6 +29,9 @@ Public Module TestSupport
             intDelayBeforeSend = 0
             intDelayBetweenTrans = 0
         End If
+        ' Forms that earlier tests left to the finalizer go now, while the display is there.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         clsDatabaseFunctions.ExecuteNonQuery(gConnectionString, CommandType.Text, "DELETE FROM Transactions")
         Dialogs.Clear()
         mAnswers.Clear()
