@@ -75,8 +75,7 @@ Public Class DatabaseFunctionsTests
 
     <Fact>
     Public Sub StatementOnAMissingTableIsLoggedWithTheServerMessage()
-        Dim strLog As String = Application.StartupPath & "\" & "Log_" & Format(Today, "dd-MM-yy") & ".txt"
-        Dim intStart As Integer = If(File.Exists(strLog), File.ReadAllText(strLog).Length, 0)
+        Dim intStart As Integer = LogText().Length
         clsDatabaseFunctions.ExecuteNonQuery(gConnectionString, CommandType.Text, "ALTER TABLE Transactions RENAME TO T2")
         Try
             Assert.False(clsDatabaseFunctions.InsertTransactions("U9", "ITEM9", Day, 0, False, False, "Issue"))
@@ -84,7 +83,7 @@ Public Class DatabaseFunctionsTests
         Finally
             clsDatabaseFunctions.ExecuteNonQuery(gConnectionString, CommandType.Text, "ALTER TABLE T2 RENAME TO Transactions")
         End Try
-        Dim strNew As String = File.ReadAllText(strLog).Substring(intStart)
+        Dim strNew As String = LogText().Substring(intStart)
         Assert.Contains("InsertTransactions, SQL Exception no such table: Transactions", strNew)
         Assert.Contains("'ITEM9'", strNew)
         Assert.Contains("GetErrors, no such table: Transactions", strNew)

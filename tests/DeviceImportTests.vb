@@ -6,7 +6,6 @@ Imports P = EvteNo.mdlPrimeworksInterface
 Public Class DeviceImportTests
     Implements IDisposable
     Private ReadOnly mDocs As String = Path.Combine(DeviceFolder, "My Documents")
-    Private ReadOnly mLog As String = Path.Combine(Application.StartupPath, "Log_" & Format(Today, "dd-MM-yy") & ".txt")
     Private mLogStart As Integer
     Private frm As frmMain
 
@@ -17,7 +16,7 @@ Public Class DeviceImportTests
         synchronised = connStatus.Disconnected
         blnIsDeviceConnected = False
         blnIsNeededToSync = True
-        If File.Exists(mLog) Then mLogStart = File.ReadAllBytes(mLog).Length
+        mLogStart = LogText().Length
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -28,7 +27,7 @@ Public Class DeviceImportTests
     End Sub
 
     Private Function NewLog() As String
-        Return Text.Encoding.UTF8.GetString(File.ReadAllBytes(mLog).Skip(mLogStart).ToArray)
+        Return LogText().Substring(mLogStart)
     End Function
 
     ' Runs SQL on the device database directly; the first column of the first row as text.

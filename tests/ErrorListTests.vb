@@ -1,5 +1,3 @@
-Imports System.Xml
-
 ''' <summary>The Error List (frmErrorDetail) against the SQL Server stand-in.</summary>
 Public Class ErrorListTests
     Implements IDisposable
@@ -63,10 +61,8 @@ Public Class ErrorListTests
         Assert.Equal("Discarded 1 record(s)", frm.lblResult.Text)
         Assert.Equal("ITEM1", ListedItems())
         Assert.Equal(0, Rows("TransactionID = " & mReturnError).Count)
-        Dim doc As New XmlDocument
-        doc.Load(strConfig)
-        Assert.Equal("0", doc.SelectSingleNode("configuration/appSettings/add[@key='SendReturn']/@value").Value)
-        Assert.Equal("0", doc.SelectSingleNode("configuration/appSettings/add[@key='SendIssue']/@value").Value)
+        Assert.Equal("0", Setting(strConfig, "SendReturn").Value)
+        Assert.Equal("0", Setting(strConfig, "SendIssue").Value)
     End Sub
 
     <Fact>

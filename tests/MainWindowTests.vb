@@ -1,5 +1,3 @@
-Imports System.Xml
-
 ''' <summary>The main window, the start-up and the database settings dialogs.</summary>
 Public Class MainWindowTests
     Implements IDisposable
@@ -36,9 +34,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub DatabaseSettingsRefuseAWrongPasswordAndAnEmptyOrDeadStringThenSaveAWorkingOne()
         Dim strConfig As String = GetType(frmMain).Assembly.Location & ".config"
-        Dim doc As New XmlDocument
-        doc.Load(strConfig)
-        gStringDBSetupPass = mdlEncryption.DESDecryptString(doc.SelectSingleNode("configuration/appSettings/add[@key='DBSetUpPass']/@value").Value)
+        gStringDBSetupPass = mdlEncryption.DESDecryptString(Setting(strConfig, "DBSetUpPass").Value)
         Dim strWorking As String = gConnectionString
         frm.Show()
         Answer(Press("Yes"), Sub(f)
@@ -58,7 +54,6 @@ Public Class MainWindowTests
                       "Database Settings: Please enter the connection string.",
                       "Database Settings: System can not connect to the Database Server with this connection string.",
                       "Database Settings: Database Settings has been changed. You must restart program to apply", "Restart EvteNo: "}, Dialogs)
-        doc.Load(strConfig)
-        Assert.Equal(strWorking, doc.SelectSingleNode("configuration/appSettings/add[@key='ConnectionString']/@value").Value)
+        Assert.Equal(strWorking, Setting(strConfig, "ConnectionString").Value)
     End Sub
 End Class

@@ -1,5 +1,3 @@
-Imports System.Xml
-
 ''' <summary>
 ''' Starts the built program as a new user would: its own copy of the program folder and its own
 ''' home, on the test X display, answered with keys.
@@ -27,10 +25,9 @@ Public Class StartUpTests
     End Sub
 
     Private Sub SetConnectionString(ByVal strFile As String, ByVal strValue As String)
-        Dim doc As New XmlDocument
-        doc.Load(strFile)
-        doc.SelectSingleNode("configuration/appSettings/add[@key='ConnectionString']/@value").Value = strValue
-        doc.Save(strFile)
+        Dim value As Xml.XmlAttribute = Setting(strFile, "ConnectionString")
+        value.Value = strValue
+        value.OwnerDocument.Save(strFile)
     End Sub
 
     Private Sub Start()

@@ -48,6 +48,19 @@ Public Module TestSupport
         Return clsDatabaseFunctions.ReturnDataset(gConnectionString, "SELECT * FROM Transactions WHERE " & strWhere & " ORDER BY TransactionID").Tables(0).Rows
     End Function
 
+    ''' <summary>The value attribute of an appSettings key in a config file.</summary>
+    Public Function Setting(ByVal strConfig As String, ByVal strKey As String) As Xml.XmlAttribute
+        Dim doc As New Xml.XmlDocument
+        doc.Load(strConfig)
+        Return doc.SelectSingleNode("configuration/appSettings/add[@key='" & strKey & "']/@value")
+    End Function
+
+    ''' <summary>The day's log, named as clsUtility.WriteToLogFile names it ("" before it exists).</summary>
+    Public Function LogText() As String
+        Dim strLog As String = Application.StartupPath & "\" & "Log_" & Format(Today, "dd-MM-yy") & ".txt"
+        Return If(File.Exists(strLog), File.ReadAllText(strLog), "")
+    End Function
+
     ' "Caption: text" of every modal dialog seen, in order.
     Public Dialogs As New List(Of String)
     Private mAnswers As New Queue(Of Action(Of Form))
