@@ -26,7 +26,9 @@ Public Module TestSupport
             AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() mStandIn.Kill()
             gConnectionString = "Data Source=127.0.0.1," & StandInPort & ";Initial Catalog=EvteNo;User ID=evteno;Password=evteno;Connect Timeout=5"
             gSQLCEConnectionString = "Data Source=\My Documents\EvteNo.sdf"
-            intDelayBeforeSend = 0
+            ' A second after a prompt closes, as staff would take to focus the library screen, so
+            ' the first keys reach the window that has focus then.
+            intDelayBeforeSend = 1
             intDelayBetweenTrans = 0
         End If
         ' Forms that earlier tests left to the finalizer go now, while the display is there.
