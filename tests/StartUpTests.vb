@@ -45,7 +45,7 @@ Public Class StartUpTests
         info.RedirectStandardError = True
         Dim xdotool As Process = Process.Start(info)
         Assert.True(xdotool.WaitForExit(30000), strTitle & " did not show")
-        Threading.Thread.Sleep(1500)
+        Threading.Thread.Sleep(2500)
         If strKey <> "" Then Process.Start("xdotool", "key " & strKey).WaitForExit()
     End Sub
 
