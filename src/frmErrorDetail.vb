@@ -195,9 +195,9 @@ Public Class frmErrorDetail
 
         Try
             ' All selected rows share one type at this point, so the first row decides which
-            ' screen the staff member is sent to. Type 1 means Issue, and every other value is
-            ' treated as Return.
-            If dg.Selected.Rows(0).Cells("TransactionType").Value = 1 Then
+            ' screen the staff member is sent to. TransactionType.Issue goes to the ISSUE screen,
+            ' and every other value is treated as Return.
+            If dg.Selected.Rows(0).Cells("TransactionType").Value = TransactionType.Issue Then
 
                 MsgBox("Please Go to Talratix ISSUE Screen to accept data !" + vbCrLf + "Click Ok button when you are ready !", MsgBoxStyle.Information, "EvteNo")
 
@@ -214,7 +214,7 @@ Public Class frmErrorDetail
 
             For Each row1 In dg.Selected.Rows
 
-                If row1.Cells("TransactionType").Value = 1 Then
+                If row1.Cells("TransactionType").Value = TransactionType.Issue Then
 
                     blnSuccess = clsDatabaseFunctions.InsertTransactions(row1.Cells("UserCode").Value, _
                                                         row1.Cells("ItemCode").Value, _
