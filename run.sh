@@ -13,11 +13,16 @@ fi
 dotnet build tests/EvteNo.Tests.vbproj -nologo -v q
 
 export MONO_IOMAP=all MONO_WINFORMS_XIM_STYLE=disabled
+# What this script starts in the background (Xvfb, the window manager, the stand-in) stops with it.
+started=""
+trap 'kill $started 2>/dev/null || true' EXIT
 if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:77
   Xvfb "$DISPLAY" -screen 0 1024x768x24 >/dev/null 2>&1 &
+  started="$!"
   sleep 2
   matchbox-window-manager -use_titlebar yes >/dev/null 2>&1 &
+  started="$started $!"
   sleep 1
 fi
 
@@ -28,7 +33,7 @@ case "${1:-}" in
   start)
     program=src/bin/Debug/net48
     mono stubs/SqlServer/bin/Debug/net48/SqlServerStandIn.exe 14333 "$program/EvteNo.db3" &
-    trap 'kill $!' EXIT
+    started="$started $!"
     sleep 2
     mono "$program/EvteNo.exe" ;;
   *) echo "usage: bash run.sh test|start" >&2; exit 2 ;;
