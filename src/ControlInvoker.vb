@@ -8,18 +8,22 @@ Friend Class ControlInvoker
         Me.control = control
     End Sub
     ''' <summary>
-    ''' Control.Invoke runs ControlInvoke on the control's UI thread and waits for it, so calls are
-    ''' dequeued in the order they were added. Failures of Invoke are swallowed and never reach the
-    ''' caller.
+    ''' Control.Invoke runs ControlInvoke on the control's UI thread and waits for it. The queue is
+    ''' locked until then, so calls from several threads go one at a time, each with its own
+    ''' arguments. Failures of Invoke are swallowed and never reach the caller; a call that did not
+    ''' run is dropped from the queue.
     ''' </summary>
     Friend Sub Invoke(ByVal invoker As MethodCallInvoker, ByVal ParamArray arguments() As Object)
-        argumentInvokeList.Enqueue(New MethodCall(invoker, arguments))
-        Try
-            control.Invoke(New EventHandler(AddressOf ControlInvoke))
-        Catch ex As Exception
-            Dim msg As String
-            msg = ex.Message
-        End Try
+        SyncLock argumentInvokeList
+            argumentInvokeList.Enqueue(New MethodCall(invoker, arguments))
+            Try
+                control.Invoke(New EventHandler(AddressOf ControlInvoke))
+            Catch ex As Exception
+                Dim msg As String
+                msg = ex.Message
+                argumentInvokeList.Clear()
+            End Try
+        End SyncLock
 
     End Sub
     Private Sub ControlInvoke(ByVal sender As Object, ByVal e As EventArgs)

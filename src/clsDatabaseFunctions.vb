@@ -155,7 +155,7 @@ Public Class clsDatabaseFunctions
                "VALUES('" & _
                strUserCode.Replace("'", "''") & "','" & _
                strItemCode.Replace("'", "''") & "',CONVERT(DATETIME, '" & _
-               Format(dtDateTime, "yyyy-MM-dd hh:mm:ss tt") & "', 102)," & intType & _
+               dtDateTime.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "', 102)," & intType & _
                ",'" & blnIsSent.ToString & "','" & blnIsError.ToString & "','" & strType.Replace("'", "''") & "') "
 
             ExecuteNonQuery(gConnectionString, CommandType.Text, strQuery)
@@ -265,13 +265,13 @@ Public Class clsDatabaseFunctions
                 strQuery = "SELECT     TransactionID, UserCode, ItemCode, DateTimeStamp, TransactionTypeName, IsSent, IsError, TransactionType " & _
                 "FROM dbo.Transactions " & _
                 "WHERE     IsSent = 1 AND ItemCode LIKE '%" & strItem.Replace("'", "''") & "%' AND UserCode LIKE '%" & strUser.Replace("'", "''") & "%' AND DateTimeStamp BETWEEN CONVERT(DATETIME, '" & _
-                Format(dtStart, "yyyy-MM-dd") & " 00:00:00', 102) AND CONVERT(DATETIME, '" & Format(dtEnd, "yyyy-MM-dd") & " 23:59:59', 102) "
+                dtStart.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & " 00:00:00', 102) AND CONVERT(DATETIME, '" & dtEnd.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & " 23:59:59', 102) "
             Else
 
                 strQuery = "SELECT     TransactionID, UserCode, ItemCode, DateTimeStamp, TransactionTypeName, IsSent, IsError, TransactionType " & _
                 "FROM dbo.Transactions " & _
                 "WHERE     IsSent = 1 AND TransactionType =" & intType & " AND ItemCode LIKE '%" & strItem.Replace("'", "''") & "%' AND UserCode LIKE '%" & strUser.Replace("'", "''") & "%' AND DateTimeStamp BETWEEN CONVERT(DATETIME, '" & _
-                Format(dtStart, "yyyy-MM-dd") & " 00:00:00', 102) AND CONVERT(DATETIME, '" & Format(dtEnd, "yyyy-MM-dd") & " 23:59:59', 102) "
+                dtStart.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & " 00:00:00', 102) AND CONVERT(DATETIME, '" & dtEnd.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & " 23:59:59', 102) "
 
             End If
 

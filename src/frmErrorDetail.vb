@@ -142,6 +142,8 @@ Public Class frmErrorDetail
 
                 Next
 
+            Else
+                Exit Sub
             End If
 
             'if success repopulate grid

@@ -181,8 +181,6 @@ Module mdlPrimeworksInterface
             db.Open()
             'initialise the batchincert object
             batchInsert = New Primeworks.DesktopSqlCe.SqlCeBatchInsert(db)
-            'open the table->will clear the table 
-            batchInsert.Open(strDeviceTable)
 
             'connect to the server and execute query
             sqlConnection = New System.Data.SqlClient.SqlConnection(strSQLConnectionString)
@@ -190,6 +188,8 @@ Module mdlPrimeworksInterface
             'execute query
             sqlCmd = New System.Data.SqlClient.SqlCommand(strSQLQuery, sqlConnection)
             sqlReader = sqlCmd.ExecuteReader
+            'open the table->will clear the table 
+            batchInsert.Open(strDeviceTable)
             'execute insert query agains jast opened table in device
             batchInsert.Execute(sqlReader)
 

@@ -14,14 +14,17 @@ Module mdlStartUpCheckFirstTimeRun
             End If
             frm = New frmDatabaseConnectionLost(strText)
             intResult = frm.ShowDialog()
+            frm.Dispose()
 
             If intResult = DialogResult.Yes Then 'Yes to continue 
                 frm = New frmDatabaseConnection
                 intResult = frm.ShowDialog()
+                frm.Dispose()
                 If intResult = DialogResult.Yes Then 'Yes to continue SQL server will be insert
                     MessageBox.Show("Database Settings has been changed. You must restart program to apply", "Database Settings", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Dim frmRestart As New frmRestartScreen()
                     frmRestart.ShowDialog()
+                    frmRestart.Dispose()
                     Exit Sub
                 Else
                     If Not blnViewOnly Then

@@ -31,6 +31,17 @@ Public Class DatabaseFunctionsTests
         Assert.Equal(GetType(Boolean), tbl.Columns("IsSent").DataType)
         Assert.Equal(GetType(DateTime), tbl.Columns("DateTimeStamp").DataType)
         Assert.Equal(#12/16/2026 2:05:09 PM#, tbl.Select("TransactionID = " & mIssue)(0)("DateTimeStamp"))
+
+        ' th-TH has no AM/PM designators and counts years in the Buddhist era.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("th-TH")
+        Try
+            Assert.True(clsDatabaseFunctions.InsertTransactions("U5", "ITEM5", #12/17/2026 3:04:05 PM#, 0, True, False, "Issue"))
+            Assert.Equal(#12/17/2026 3:04:05 PM#, Rows("ItemCode = 'ITEM5'")(0)("DateTimeStamp"))
+            Assert.Equal("ITEM5", Items(clsDatabaseFunctions.GetSentItemDataset("U5", "", #12/17/2026#, #12/17/2026#, -1)))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>

@@ -104,6 +104,18 @@ Public Class ErrorListTests
     End Sub
 
     <Fact>
+    Public Sub InvokerDropsACallThatCouldNotRunSoTheNextCallRunsItsOwn()
+        Dim colRan As New List(Of Object)
+        Dim ctl As New Control
+        Dim invoker As New ControlInvoker(ctl)
+        invoker.Invoke(Sub(args) colRan.Add(args(0)), "before the handle")
+        Dim hWnd As IntPtr = ctl.Handle
+        invoker.Invoke(Sub(args) colRan.Add(args(0)), "after")
+        Assert.Equal(New Object() {"after"}, colRan)
+        ctl.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub HelpExplainsSelectionAndCloseCloses()
         Answer(Press("OK"))
         frm.btnHelp.PerformClick()
