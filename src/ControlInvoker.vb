@@ -19,8 +19,6 @@ Friend Class ControlInvoker
             Try
                 control.Invoke(New EventHandler(AddressOf ControlInvoke))
             Catch ex As Exception
-                Dim msg As String
-                msg = ex.Message
                 argumentInvokeList.Clear()
             End Try
         End SyncLock

@@ -139,7 +139,6 @@ Public Class clsDatabaseFunctions
     Public Shared Function InsertTransactions(ByVal strUserCode As String, ByVal strItemCode As String, ByVal dtDateTime As DateTime, ByVal intType As Integer, _
                                               ByVal blnIsSent As Boolean, ByVal blnIsError As Boolean, ByVal strType As String) As Boolean
         Dim strQuery As String = ""
-        Dim RecDataset As New DataSet
         ' If the insert fails, this returns False and logs the statement. It never throws, so
         ' callers must check the result.
         InsertTransactions = True
@@ -169,7 +168,6 @@ Public Class clsDatabaseFunctions
     Public Shared Function GetUserForReturnsDataset() As DataSet
         Dim strQuery As String = ""
         Dim RecDataset As New DataSet
-        Dim blnError As Boolean = False
         Try
             ' TransactionType 1 is a return and 0 is an issue, matching GetUnsentReturns and
             ' GetUnsentIssues. There is no DISTINCT, so a user appears once for each pending
@@ -186,7 +184,6 @@ Public Class clsDatabaseFunctions
     Public Shared Function GetUserForIssuesDataset() As DataSet
         Dim strQuery As String = ""
         Dim RecDataset As New DataSet
-        Dim blnError As Boolean = False
         Try
             ' One row per pending issue, so a user with several unsent issues appears several
             ' times.
@@ -202,7 +199,6 @@ Public Class clsDatabaseFunctions
     Public Shared Function GetUsentItemByUserByTypeDataset(ByVal strUserCode As String, ByVal intType As Integer) As DataSet
         Dim strQuery As String = ""
         Dim RecDataset As New DataSet
-        Dim blnError As Boolean = False
         Try
             ' Only rows that are neither sent nor flagged as errors, for one user and one type.
             strQuery = "SELECT     TransactionID,ItemCode, DateTimeStamp, TransactionType, IsSent, UserCode " & _
@@ -218,7 +214,6 @@ Public Class clsDatabaseFunctions
     Public Shared Function GetErrorsDataset(ByVal strUser As String, ByVal strItem As String, ByVal intType As Integer) As DataSet
         Dim strQuery As String = ""
         Dim RecDataset As New DataSet
-        Dim blnError As Boolean = False
         Try
             ' Any negative intType returns errors of every type. An empty user or item text
             ' becomes LIKE '%%' and matches every row.
@@ -242,7 +237,6 @@ Public Class clsDatabaseFunctions
     Public Shared Function GetItemDataset() As DataSet
         Dim strQuery As String = ""
         Dim RecDataset As New DataSet
-        Dim blnError As Boolean = False
         Try
             strQuery = "SELECT     TransactionID,ItemCode, DateTimeStamp, TransactionType, IsSent, UserCode " & _
             "FROM Transactions "
@@ -256,7 +250,6 @@ Public Class clsDatabaseFunctions
     Public Shared Function GetSentItemDataset(ByVal strUser As String, ByVal strItem As String, ByVal dtStart As Date, ByVal dtEnd As Date, ByVal intType As Integer) As DataSet
         Dim strQuery As String = ""
         Dim RecDataset As New DataSet
-        Dim blnError As Boolean = False
         Try
             ' Only -1 means all types here. Any other value, including other negative numbers,
             ' filters on that exact TransactionType.
@@ -285,7 +278,6 @@ Public Class clsDatabaseFunctions
     Public Shared Function GetItemLastTransactionDataset(ByVal strItemCode As String, ByVal lngCurrentTranID As Long, ByVal dtCurrentDateTime As Date) As DataSet
         Dim strQuery As String = ""
         Dim RecDataset As New DataSet
-        Dim blnError As Boolean = False
         Try
             ' Rows are sorted newest first, so row 0 is the latest sent transaction for the item,
             ' not counting the current one.
@@ -299,7 +291,6 @@ Public Class clsDatabaseFunctions
         Return RecDataset
     End Function
     Public Shared Function UpdateTransactionStatus(ByVal lngID As Long, ByVal blnIsSent As Boolean) As Boolean
-        Dim Rectemp As New DataSet
         UpdateTransactionStatus = True
         Try
             Dim strUpdate As String = "UPDATE Transactions SET IsSent = '" & blnIsSent & "' WHERE TransactionID = " & lngID
@@ -312,7 +303,6 @@ Public Class clsDatabaseFunctions
         End Try
     End Function
     Public Shared Function UpdateErrorStatus(ByVal lngID As Long, ByVal blnIsError As Boolean) As Boolean
-        Dim Rectemp As New DataSet
         UpdateErrorStatus = True
         Try
             Dim strUpdate As String = "UPDATE Transactions SET IsError = '" & blnIsError & "' WHERE TransactionID = " & lngID
@@ -325,7 +315,6 @@ Public Class clsDatabaseFunctions
     End Function
 
     Public Shared Function DeleteTransaction(ByVal lngID As Long) As Boolean
-        Dim Rectemp As New DataSet
         DeleteTransaction = True
         Try
             Dim strUpdate As String = "DELETE FROM Transactions WHERE TransactionID = " & lngID
