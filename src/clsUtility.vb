@@ -47,7 +47,7 @@ Public Class clsUtility
         Dim w As System.IO.StreamWriter = Nothing
         Dim w1 As System.IO.StreamWriter = Nothing
         Try
-            strFileName = Application.StartupPath & "\" & "Log_" & Format(Today, "dd-MM-yy").ToString & ".txt"
+            strFileName = Application.StartupPath & "\" & "Log_" & Format(Today, "dd-MM-yy") & ".txt"
             ' OpenOrCreate creates the day's file if it is missing, so the Append open below
             ' always finds it.
             fs = New System.IO.FileStream(strFileName, _
@@ -78,7 +78,7 @@ Public Class clsUtility
         Dim w As System.IO.StreamWriter = Nothing
         Dim w1 As System.IO.StreamWriter = Nothing
         Try
-            strFileName = Application.StartupPath & "\" & "Log_" & Format(Today, "dd-MM-yy").ToString & ".txt"
+            strFileName = Application.StartupPath & "\" & "Log_" & Format(Today, "dd-MM-yy") & ".txt"
             fs = New System.IO.FileStream(strFileName, _
                                           System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite)
             w = New System.IO.StreamWriter(fs)
