@@ -122,7 +122,7 @@ Module mdlPrimeworksInterface
             Dim arrStrOne() As String = Split(strConn, "=")
             Dim strFileLocation As String = arrStrOne(1)
 
-            If mdlStartUp.x_rapi.DeviceFileExists(strFileLocation) Then
+            If mdlStartUp.m_rapi.DeviceFileExists(strFileLocation) Then
                 blnReturn = True
             End If
 

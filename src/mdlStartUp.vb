@@ -23,8 +23,8 @@ Module mdlStartUp
 #End Region
     Public gStringDBSetupPass As String = mdlEncryption.DESDecryptString(System.Configuration.ConfigurationManager.AppSettings("DBSetUpPass"))
 
-    Public WithEvents x_Activesync As ActiveSync
-    Public WithEvents x_rapi As New RAPI
+    Public WithEvents m_activesync As ActiveSync
+    Public WithEvents m_rapi As New RAPI
     Public blnIsWorking As Boolean = False
     Public blnIsDeviceConnected As Boolean = False
     Public blnIsNeededToSync As Boolean = True
@@ -34,16 +34,16 @@ Module mdlStartUp
     Public intDelayBeforeSend As Integer = System.Configuration.ConfigurationManager.AppSettings("DelayBeforeSendInSec")
     Public intDelayBetweenTrans As Integer = System.Configuration.ConfigurationManager.AppSettings("DelayBetweenTransInSec")
 
-    Private Sub m_activesync_Active() Handles x_Activesync.Active
+    Private Sub m_activesync_Active() Handles m_activesync.Active
         Try
-            x_rapi.Connect()
+            m_rapi.Connect()
             synchronised = connStatus.NewConnection
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
     End Sub
 
-    Private Sub x_Activesync_Disconnect() Handles x_Activesync.Disconnect
+    Private Sub m_activesync_Disconnect() Handles m_activesync.Disconnect
         If synchronised = connStatus.ProgramStart Then Exit Sub
         synchronised = connStatus.JustDisconnected
     End Sub
@@ -54,8 +54,8 @@ Module mdlStartUp
             Dim sw As StreamWriter = Nothing
 
             Try
-                x_Activesync = x_rapi.ActiveSync
-                If x_rapi.DevicePresent Then
+                m_activesync = m_rapi.ActiveSync
+                If m_rapi.DevicePresent Then
                     blnIsDeviceConnected = True
                     synchronised = connStatus.Connected
                 End If

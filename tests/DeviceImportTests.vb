@@ -12,7 +12,7 @@ Public Class DeviceImportTests
     Public Sub New()
         StartStandIn()
         If Directory.Exists(DeviceFolder) Then Directory.Delete(DeviceFolder, True)
-        x_Activesync = x_rapi.ActiveSync
+        m_activesync = m_rapi.ActiveSync
         synchronised = connStatus.Disconnected
         blnIsDeviceConnected = False
         blnIsNeededToSync = True
